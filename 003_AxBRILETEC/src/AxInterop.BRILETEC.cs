@@ -22,19 +22,19 @@ namespace AxBRILETEC
         
         public virtual void DataEvent(int status)
         {
-            __VelmebexEcrSwing_DataEventEvent e = new __VelmebexEcrSwing_DataEventEvent(status);
+            __RchEcrSwing_DataEventEvent e = new __RchEcrSwing_DataEventEvent(status);
             this.parent.RaiseOnDataEvent(parent, e);
         }
         
         public virtual void StatusUpdateEvent(int status)
         {
-            __VelmebexEcrSwing_StatusUpdateEventEvent e = new __VelmebexEcrSwing_StatusUpdateEventEvent(status);
+            __RchEcrSwing_StatusUpdateEventEvent e = new __RchEcrSwing_StatusUpdateEventEvent(status);
             this.parent.RaiseOnStatusUpdateEvent(parent, e);
         }
         
         public virtual void ErrorEvent(int resultCode, int resultCodeExtended, int errorLocus, ref int pErrorResponse)
         {
-            __VelmebexEcrSwing_ErrorEventEvent e = new __VelmebexEcrSwing_ErrorEventEvent(resultCode, resultCodeExtended, errorLocus, pErrorResponse);
+            __RchEcrSwing_ErrorEventEvent e = new __RchEcrSwing_ErrorEventEvent(resultCode, resultCodeExtended, errorLocus, pErrorResponse);
             this.parent.RaiseOnErrorEvent(parent, e);
             // Copy the value back only after the handlers have run, so that a response a handler
             // sets on the event object reaches the calling component through the ref parameter.
@@ -43,13 +43,13 @@ namespace AxBRILETEC
         
         public virtual void OutputCompleteEvent(int outputID)
         {
-            __VelmebexEcrSwing_OutputCompleteEventEvent e = new __VelmebexEcrSwing_OutputCompleteEventEvent(outputID);
+            __RchEcrSwing_OutputCompleteEventEvent e = new __RchEcrSwing_OutputCompleteEventEvent(outputID);
             this.parent.RaiseOnOutputCompleteEvent(parent, e);
         }
         
         public virtual void DirectIOEvent(int command, ref int pData, ref string pString)
         {
-            __VelmebexEcrSwing_DirectIOEventEvent e = new __VelmebexEcrSwing_DirectIOEventEvent(command, pData, pString);
+            __RchEcrSwing_DirectIOEventEvent e = new __RchEcrSwing_DirectIOEventEvent(command, pData, pString);
             this.parent.RaiseOnDirectIOEvent(parent, e);
             // Both ref values go back to the caller after the handlers run, so a handler can
             // answer a direct input/output command by changing pData or pString.
@@ -59,7 +59,7 @@ namespace AxBRILETEC
         
         public virtual void ReceiveDataEvent(string pString)
         {
-            __VelmebexEcrSwing_ReceiveDataEventEvent e = new __VelmebexEcrSwing_ReceiveDataEventEvent(pString);
+            __RchEcrSwing_ReceiveDataEventEvent e = new __RchEcrSwing_ReceiveDataEventEvent(pString);
             this.parent.RaiseOnReceiveDataEvent(parent, e);
         }
     }

@@ -30,8 +30,8 @@ namespace AxPelnoVio
         public int resultCodeExtended;
         public int errorLocus;
         /// <summary>
-        /// Only a copy of the value is held here, so assigning to this field does not send anything
-        /// back to the control.
+        /// A handler sets its response here; the event multicaster copies it back to the control
+        /// after the handlers run.
         /// </summary>
         public int pErrorResponse;
         public __VelmebexEcrGlobe_ErrorEventEvent(int resultCode, int resultCodeExtended, int errorLocus, int pErrorResponse)

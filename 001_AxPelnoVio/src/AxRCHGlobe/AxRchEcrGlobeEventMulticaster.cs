@@ -2,6 +2,7 @@ namespace AxRCHGlobe
 {
 	using System;
 	using RCHGlobe;
+	using AxPelnoVio;
 
 	/// <summary>
 	/// Receives the control's COM events and re-raises each on the parent host, with the parent as
@@ -21,7 +22,7 @@ namespace AxRCHGlobe
 
 		public virtual void DataEvent( Int32 status )
 		{
-			__RchEcrGlobe_DataEventEvent e = new __RchEcrGlobe_DataEventEvent( status );
+			__VelmebexEcrGlobe_DataEventEvent e = new __VelmebexEcrGlobe_DataEventEvent( status );
 
 			parent.RaiseOnDataEvent( parent, e );
 
@@ -30,7 +31,7 @@ namespace AxRCHGlobe
 
 		public virtual void StatusUpdateEvent( Int32 status )
 		{
-			__RchEcrGlobe_StatusUpdateEventEvent e = new __RchEcrGlobe_StatusUpdateEventEvent( status );
+			__VelmebexEcrGlobe_StatusUpdateEventEvent e = new __VelmebexEcrGlobe_StatusUpdateEventEvent( status );
 
 			parent.RaiseOnStatusUpdateEvent( parent, e );
 
@@ -39,7 +40,7 @@ namespace AxRCHGlobe
 
 		public virtual void ErrorEvent( Int32 resultCode, Int32 resultCodeExtended, Int32 errorLocus, ref Int32 pErrorResponse )
 		{
-			__RchEcrGlobe_ErrorEventEvent e = new __RchEcrGlobe_ErrorEventEvent( resultCode, resultCodeExtended, errorLocus, pErrorResponse );
+			__VelmebexEcrGlobe_ErrorEventEvent e = new __VelmebexEcrGlobe_ErrorEventEvent( resultCode, resultCodeExtended, errorLocus, pErrorResponse );
 
 			parent.RaiseOnErrorEvent( parent, e );
 			// Copied back only after the handlers run, so a response a handler sets reaches the
@@ -51,7 +52,7 @@ namespace AxRCHGlobe
 
 		public virtual void OutputCompleteEvent( Int32 outputID )
 		{
-			__RchEcrGlobe_OutputCompleteEventEvent e = new __RchEcrGlobe_OutputCompleteEventEvent( outputID );
+			__VelmebexEcrGlobe_OutputCompleteEventEvent e = new __VelmebexEcrGlobe_OutputCompleteEventEvent( outputID );
 
 			parent.RaiseOnOutputCompleteEvent( parent, e );
 
@@ -60,7 +61,7 @@ namespace AxRCHGlobe
 
 		public virtual void DirectIOEvent( Int32 command, ref Int32 pData, ref String pString )
 		{
-			__RchEcrGlobe_DirectIOEventEvent e = new __RchEcrGlobe_DirectIOEventEvent( command, pData, pString );
+			__VelmebexEcrGlobe_DirectIOEventEvent e = new __VelmebexEcrGlobe_DirectIOEventEvent( command, pData, pString );
 			
 			parent.RaiseOnDirectIOEvent( parent, e );
 			// Both ref values must be written back after raising so handler edits reach the
@@ -73,7 +74,7 @@ namespace AxRCHGlobe
 
 		public virtual void ReceiveDataEvent( String pString )
 		{
-			__RchEcrGlobe_ReceiveDataEventEvent e = new __RchEcrGlobe_ReceiveDataEventEvent( pString );
+			__VelmebexEcrGlobe_ReceiveDataEventEvent e = new __VelmebexEcrGlobe_ReceiveDataEventEvent( pString );
 
 			parent.RaiseOnReceiveDataEvent( parent, e );
 

@@ -5,6 +5,7 @@ namespace NucleoStandIn
     using System.Reflection;
     using System.Runtime.InteropServices.ComTypes;
     using System.Windows.Forms;
+    using AxValreZo;
     using ValreZo;
 
     public static class ComSite
@@ -14,20 +15,19 @@ namespace NucleoStandIn
 
         /// <summary>
         /// As Windows does when it creates the control: the driver becomes the control's ActiveX
-        /// object, AxHost attaches its interfaces and creates its sink, and the sink is advised on
-        /// the driver's connection point, as ConnectionPointCookie does.
+        /// object and AxHost attaches its interfaces; the control's event multicaster is advised on
+        /// the driver's connection point, as CreateSink's ConnectionPointCookie does. CreateSink
+        /// itself is not called: Mono's ConnectionPointCookie throws, and so does its finalizer.
         /// </summary>
-        public static void Attach(AxHost control, NucleoDriver driver)
+        public static void Attach(AxVelmebexEcrNucleo control, NucleoDriver driver)
         {
             Instance.SetValue(control, driver);
             typeof(AxHost).GetMethod("AttachInterfaces", Private).Invoke(control, null);
-            typeof(AxHost).GetMethod("CreateSink", Private).Invoke(control, null);
-            object sink = control.GetType().GetField("eventMulticaster", Private).GetValue(control);
             Guid iid = typeof(__VelmebexEcrNucleo).GUID;
             IConnectionPoint point;
             ((IConnectionPointContainer)driver).FindConnectionPoint(ref iid, out point);
             int cookie;
-            point.Advise(sink, out cookie);
+            point.Advise(new AxVelmebexEcrNucleoEventMulticaster(control), out cookie);
         }
 
         /// <summary>Clears the ActiveX object, which Mono's AxHost.Dispose cannot release.</summary>

@@ -134,7 +134,7 @@ Namespace BackOffice
       End Try
     End Function
 
-    Private Function Ricezione(u_id As String, dest As String, options As Hashtable) As String
+    Public Function Ricezione(u_id As String, dest As String, options As Hashtable) As String
       Dim fields As New Hashtable
 
       With fields
@@ -159,7 +159,7 @@ Namespace BackOffice
       End Try
     End Function
 
-    Private Function RevocaRicezione(u_id As String, dest As String, sharecode As String) As String
+    Public Function RevocaRicezione(u_id As String, dest As String, sharecode As String) As String
       Dim fields As New Hashtable
 
       With fields

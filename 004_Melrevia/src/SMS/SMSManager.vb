@@ -19,7 +19,7 @@ Namespace SMS
     Private _login As String
     Private _pwd As String
     Private _udh As String
-    Private _batchCode As String
+    Private _batchCode As String = String.Empty
 
     Dim melreviaQty As New Hashtable()
 
@@ -105,6 +105,7 @@ Namespace SMS
         .Add("url", url)
         .Add("return_id", IIf(WithReturn, "1", "0"))
         .Add("batch_code", _batchCode)
+        .Add("qty", If(melreviaQty(_quality) Is Nothing, String.Empty, melreviaQty(_quality).ToString()))
         .Add("domain", _domain)
         .Add("path", "/sms/send.php")
       End With

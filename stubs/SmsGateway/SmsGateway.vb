@@ -85,11 +85,15 @@ Public Class Gateway
       Dim status As Integer = 200
       Dim reply As String
       SyncLock _accounts
-        If context.Request.Url.AbsolutePath = "/wsdl/index.php" Then
-          reply = ReceiveSms(XDocument.Parse(body), status)
-        Else
-          reply = Answer(context.Request.Url.AbsolutePath, System.Web.HttpUtility.ParseQueryString(body))
-        End If
+        Try
+          If context.Request.Url.AbsolutePath = "/wsdl/index.php" Then
+            reply = ReceiveSms(XDocument.Parse(body), status)
+          Else
+            reply = Answer(context.Request.Url.AbsolutePath, System.Web.HttpUtility.ParseQueryString(body))
+          End If
+        Catch ex As Exception
+          reply = "KO Malformed request: " & ex.Message
+        End Try
       End SyncLock
       Dim bytes As Byte() = Encoding.UTF8.GetBytes(reply)
       context.Response.StatusCode = status

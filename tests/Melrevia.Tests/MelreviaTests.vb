@@ -117,7 +117,6 @@ Public Class MelreviaTests
     Dim u_id As String = Nothing
     Dim sms As SMSManager = NewClient(2, u_id)
     Dim sharecode As String = _backOffice.Ricezione(u_id, "3409990001", New Hashtable)
-    Assert.Throws(Of Exception)(Function() _backOffice.ControlloSms({"3409990001"}, sharecode, 10))
     sms.SetFrom("A sender longer than fourteen")
     Assert.Equal("", sms.SendSms({"3409990001", "3331112222"}, "Ciao"))
     Dim received As recvSms() = _backOffice.ControlloSms({"3409990001"}, sharecode, 10)

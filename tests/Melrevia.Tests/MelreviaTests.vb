@@ -5,7 +5,7 @@ Imports Melrevia.BackOffice
 Imports Melrevia.SMS
 Imports Xunit
 
-''' <summary>The stand-in gateway, started once on a free loopback port for all the tests.</summary>
+''' <summary>The stand-in gateway, started once on a free loopback port for all the tests, its reseller's password with a character that XML escapes.</summary>
 Public Class GatewayFixture
   Implements IDisposable
 
@@ -16,7 +16,7 @@ Public Class GatewayFixture
     probe.Start()
     Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
     probe.Stop()
-    Gateway = New Gateway(port, "reseller", "secret")
+    Gateway = New Gateway(port, "reseller", "fish&chips")
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
@@ -29,7 +29,7 @@ Public Class MelreviaTests
   Implements IClassFixture(Of GatewayFixture)
 
   Private ReadOnly _url As String
-  Private ReadOnly _backOffice As New BackOfficeManager("reseller", "secret")
+  Private ReadOnly _backOffice As New BackOfficeManager("reseller", "fish&chips")
   Private Shared _clients As Integer
 
   Public Sub New(fixture As GatewayFixture)

@@ -18,7 +18,7 @@ Namespace BackOffice
     Private _auth As Integer = MELREVIA_AUTH_PLAIN
     Private _username As String
     Private _password As String
-    Private _domain As String = "http://multilevel.melrevia.it"
+    Private _domain As String = "https://multilevel.melrevia.it"
 
     Public Sub New(username As String, password As String)
       _username = username
@@ -50,10 +50,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -75,10 +75,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -98,10 +98,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return Val(resstring.Substring(2, resstring.Length - 2).Trim)
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -124,7 +124,7 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "KO" Then
+        If Left(resstring, 2) = "KO" Then
           Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
         Else
           Return resstring
@@ -149,10 +149,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -174,10 +174,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -198,10 +198,10 @@ Namespace BackOffice
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -243,11 +243,12 @@ Namespace BackOffice
       requestStream.Write(bytesdata, 0, bytesdata.Length)
       requestStream.Close()
 
-      Dim response As HttpWebResponse = request.GetResponse()
+      Using response As HttpWebResponse = request.GetResponse()
 
-      Dim reader As New StreamReader(response.GetResponseStream)
+        Dim reader As New StreamReader(response.GetResponseStream)
 
-      Return reader.ReadToEnd
+        Return reader.ReadToEnd
+      End Using
     End Function
 
     Public Function ControlloSms(rcpts As String(), sharecode As String, messages As Integer) As recvSms()
@@ -257,10 +258,10 @@ Namespace BackOffice
       Dim xml As String = "<SOAP-ENV:Envelope xmlns:SOAP-ENV=""http://schemas.xmlsoap.org/soap/envelope/"" xmlns:ns1=""urn:receiveSmswsdl"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:SOAP-ENC=""http://schemas.xmlsoap.org/soap/encoding/"" SOAP-ENV:encodingStyle=""http://schemas.xmlsoap.org/soap/encoding/"">" + Environment.NewLine +
                           "  <SOAP-ENV:Body>" + Environment.NewLine +
                           "    <ns1:receiveSms>" + Environment.NewLine +
-                          "      <user xsi:type=""xsd:string"">" + _username + "</user>" + Environment.NewLine +
-                          "      <pass xsi:type=""xsd:string"">" + _password + "</pass>" + Environment.NewLine +
-                          "      <rcpt xsi:type=""xsd:string"">" + String.Join(",", rcpts) + "</rcpt>" + Environment.NewLine +
-                          "      <sharecode xsi:type=""xsd:string"">" + sharecode + "</sharecode>" + Environment.NewLine +
+                          "      <user xsi:type=""xsd:string"">" + System.Security.SecurityElement.Escape(_username) + "</user>" + Environment.NewLine +
+                          "      <pass xsi:type=""xsd:string"">" + System.Security.SecurityElement.Escape(_password) + "</pass>" + Environment.NewLine +
+                          "      <rcpt xsi:type=""xsd:string"">" + System.Security.SecurityElement.Escape(String.Join(",", rcpts)) + "</rcpt>" + Environment.NewLine +
+                          "      <sharecode xsi:type=""xsd:string"">" + System.Security.SecurityElement.Escape(sharecode) + "</sharecode>" + Environment.NewLine +
                           "      <messages xsi:type=""xsd:string"">" + CStr(messages) + "</messages>" + Environment.NewLine +
                           "      <version xsi:type=""xsd:string"">0</version>" + Environment.NewLine +
                           "    </ns1:receiveSms>" + Environment.NewLine +
@@ -307,12 +308,13 @@ Namespace BackOffice
 
         ' Find detailed error
         If ex.Response IsNot Nothing Then
-          Dim reader2 As New StreamReader(ex.Response.GetResponseStream)
-          Dim ds As New DataSet
-          ds.ReadXml(reader2)
-          If ds.Tables("fault") IsNot Nothing AndAlso ds.Tables("fault").Rows.Count > 0 Then
-            message = ds.Tables("fault").Rows(0).Item("faultstring").ToString()
-          End If
+          Using reader2 As New StreamReader(ex.Response.GetResponseStream)
+            Dim ds As New DataSet
+            ds.ReadXml(reader2)
+            If ds.Tables("fault") IsNot Nothing AndAlso ds.Tables("fault").Rows.Count > 0 Then
+              message = ds.Tables("fault").Rows(0).Item("faultstring").ToString()
+            End If
+          End Using
         End If
 
         Throw New Exception(message)

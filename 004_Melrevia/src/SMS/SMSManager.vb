@@ -15,7 +15,7 @@ Namespace SMS
     Private _auth As Integer = MELREVIA_AUTH_PLAIN
     Private _quality As Integer
     Private _from As String = "MelreviaSms"
-    Private _domain As String = "http://multilevel.melrevia.it"
+    Private _domain As String = "https://multilevel.melrevia.it"
     Private _login As String
     Private _pwd As String
     Private _udh As String
@@ -82,10 +82,10 @@ Namespace SMS
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return Val(resstring.Substring(2, resstring.Length - 2).Trim)
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -112,10 +112,10 @@ Namespace SMS
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           Return resstring.Substring(2, resstring.Length - 2).Trim()
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -136,14 +136,14 @@ Namespace SMS
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "OK" Then
+        If Left(resstring, 2) = "OK" Then
           If resstring.Substring(2, resstring.Length - 2).Trim().Length > 0 Then
             Return resstring.Substring(2, resstring.Length - 2).Trim()
           End If
 
           Return "OK"
         Else
-          Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
+          Throw New Exception(Mid(resstring, 3).Trim())
         End If
       Catch ex As Exception
         Throw New Exception(ex.Message, ex)
@@ -165,7 +165,7 @@ Namespace SMS
 
       Try
         Dim resstring As String = SendHttpPost(fields).Trim()
-        If resstring.Substring(0, 2) = "KO" Then
+        If Left(resstring, 2) = "KO" Then
           Throw New Exception(resstring.Substring(2, resstring.Length - 2).Trim())
         Else
           Return resstring
@@ -210,11 +210,12 @@ Namespace SMS
       requestStream.Write(bytesdata, 0, bytesdata.Length)
       requestStream.Close()
 
-      Dim response As System.Net.HttpWebResponse = request.GetResponse()
+      Using response As System.Net.HttpWebResponse = request.GetResponse()
 
-      Dim reader As New System.IO.StreamReader(response.GetResponseStream)
+        Dim reader As New System.IO.StreamReader(response.GetResponseStream)
 
-      Return reader.ReadToEnd
+        Return reader.ReadToEnd
+      End Using
     End Function
   End Class
 

@@ -36,64 +36,65 @@ namespace AlriDor
         {
         }
 
-        public void DataEvent(int a)
+        public void DataEvent(int status)
         {
             if (m_DataEventDelegate != null)
             {
-                m_DataEventDelegate(a);
+                m_DataEventDelegate(status);
                 return;
             }
         }
 
-        public void StatusUpdateEvent(int a)
+        public void StatusUpdateEvent(int status)
         {
             if (m_StatusUpdateEventDelegate != null)
             {
-                m_StatusUpdateEventDelegate(a);
+                m_StatusUpdateEventDelegate(status);
                 return;
             }
         }
 
         /// <summary>
         /// The ref argument is handed to the handler by reference, so whatever the handler assigns
-        /// to d is what goes back to the caller; with no handler, d returns unchanged.
+        /// to pErrorResponse is what goes back to the caller; with no handler, pErrorResponse returns
+        /// unchanged.
         /// </summary>
-        public void ErrorEvent(int a, int b, int c, ref int d)
+        public void ErrorEvent(int resultCode, int resultCodeExtended, int errorLocus, ref int pErrorResponse)
         {
             if (m_ErrorEventDelegate != null)
             {
-                m_ErrorEventDelegate(a, b, c, ref d);
+                m_ErrorEventDelegate(resultCode, resultCodeExtended, errorLocus, ref pErrorResponse);
                 return;
             }
         }
 
-        public void OutputCompleteEvent(int a)
+        public void OutputCompleteEvent(int outputID)
         {
             if (m_OutputCompleteEventDelegate != null)
             {
-                m_OutputCompleteEventDelegate(a);
+                m_OutputCompleteEventDelegate(outputID);
                 return;
             }
         }
 
         /// <summary>
-        /// As with ErrorEvent, b and c come back holding whatever the handler wrote, or unchanged
-        /// when no handler is set.
+        /// As with ErrorEvent, pData and pString come back holding whatever the handler wrote, or
+        /// unchanged when no handler is set.
         /// </summary>
-        public void DirectIOEvent(int a, ref int b, ref string c)
+        public void DirectIOEvent(int command, ref int pData, ref string pString)
         {
             if (m_DirectIOEventDelegate != null)
             {
-                m_DirectIOEventDelegate(a, ref b, ref c);
+                m_DirectIOEventDelegate(command, ref pData, ref pString);
                 return;
             }
         }
 
-        public void ReceiveDataEvent(string a)
+        public void ReceiveDataEvent(string pString)
         {
             if (m_ReceiveDataEventDelegate != null)
             {
-                m_ReceiveDataEventDelegate(a);
+                m_ReceiveDataEventDelegate(pString);
                 return;
             }
         }

@@ -36,56 +36,56 @@ namespace ValreZo
         {
         }
 
-        public void DataEvent(int a)
+        public void DataEvent(int status)
         {
             if (m_DataEventDelegate != null)
             {
-                m_DataEventDelegate(a);
+                m_DataEventDelegate(status);
                 return;
             }
         }
 
-        public void StatusUpdateEvent(int a)
+        public void StatusUpdateEvent(int status)
         {
             if (m_StatusUpdateEventDelegate != null)
             {
-                m_StatusUpdateEventDelegate(a);
+                m_StatusUpdateEventDelegate(status);
                 return;
             }
         }
 
-        public void ErrorEvent(int a, int b, int c, ref int d)
+        public void ErrorEvent(int resultCode, int resultCodeExtended, int errorLocus, ref int pErrorResponse)
         {
             if (m_ErrorEventDelegate != null)
             {
-                m_ErrorEventDelegate(a, b, c, ref d);
+                m_ErrorEventDelegate(resultCode, resultCodeExtended, errorLocus, ref pErrorResponse);
                 return;
             }
         }
 
-        public void OutputCompleteEvent(int a)
+        public void OutputCompleteEvent(int outputID)
         {
             if (m_OutputCompleteEventDelegate != null)
             {
-                m_OutputCompleteEventDelegate(a);
+                m_OutputCompleteEventDelegate(outputID);
                 return;
             }
         }
 
-        public void DirectIOEvent(int a, ref int b, ref string c)
+        public void DirectIOEvent(int command, ref int pData, ref string pString)
         {
             if (m_DirectIOEventDelegate != null)
             {
-                m_DirectIOEventDelegate(a, ref b, ref c);
+                m_DirectIOEventDelegate(command, ref pData, ref pString);
                 return;
             }
         }
 
-        public void ReceiveDataEvent(string a)
+        public void ReceiveDataEvent(string pString)
         {
             if (m_ReceiveDataEventDelegate != null)
             {
-                m_ReceiveDataEventDelegate(a);
+                m_ReceiveDataEventDelegate(pString);
                 return;
             }
         }

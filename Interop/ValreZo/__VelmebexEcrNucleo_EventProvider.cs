@@ -18,13 +18,10 @@ namespace ValreZo
         /// </summary>
         private void Init()
         {
-            IConnectionPoint tmpConnectionPoint = null;
-            Guid IID___VelmebexEcrNucleo_Event = new Guid(
-                0xDD51E40C, 0x7B4A, 0x4322, 0xA7, 0x8E, 0x1C, 0xA6, 0x63, 0xA4, 0xA3, 0x27);
+            Guid IID___VelmebexEcrNucleo_Event = typeof(__VelmebexEcrNucleo).GUID;
             // Finds the driver's outgoing event interface by this IID. Every sink advised below
             // must implement that interface.
-            m_ConnectionPointContainer.FindConnectionPoint(ref IID___VelmebexEcrNucleo_Event, out tmpConnectionPoint);
-            m_ConnectionPoint = (IConnectionPoint)tmpConnectionPoint;
+            m_ConnectionPointContainer.FindConnectionPoint(ref IID___VelmebexEcrNucleo_Event, out m_ConnectionPoint);
             // Init also starts a fresh sink list, so it runs only while m_ConnectionPoint is null.
             // The list then gains one entry per successful add.
             m_aEventSinkHelpers = new ArrayList();
@@ -32,7 +29,6 @@ namespace ValreZo
         public void add_DataEvent(__VelmebexEcrNucleo_DataEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 // All adds and removes lock on this instance, so the list and the connection point
@@ -45,13 +41,10 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
                 // Advise runs before the sink is stored. If it throws, no list entry exists for a
-                // subscription the driver never accepted.
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                // The cookie returned by Advise is the only key Unadvise accepts, so it is kept
-                // with the sink.
-                tmpSinkHelper.m_dwCookie = cookie;
+                // subscription the driver never accepted. The cookie it returns is the only key
+                // Unadvise accepts, so it is kept with the sink.
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_DataEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
@@ -116,7 +109,6 @@ namespace ValreZo
         public void add_StatusUpdateEvent(__VelmebexEcrNucleo_StatusUpdateEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 Monitor.Enter(this);
@@ -125,11 +117,9 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
-                // Same pattern as add_DataEvent: advise first, then keep the cookie and the
-                // handler on the sink.
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                tmpSinkHelper.m_dwCookie = cookie;
+                // Same pattern as add_DataEvent: advise first, keeping the cookie on the sink, then
+                // the handler.
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_StatusUpdateEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
@@ -180,7 +170,6 @@ namespace ValreZo
         public void add_ErrorEvent(__VelmebexEcrNucleo_ErrorEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 Monitor.Enter(this);
@@ -189,9 +178,7 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                tmpSinkHelper.m_dwCookie = cookie;
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_ErrorEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
@@ -239,7 +226,6 @@ namespace ValreZo
         public void add_OutputCompleteEvent(__VelmebexEcrNucleo_OutputCompleteEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 Monitor.Enter(this);
@@ -248,9 +234,7 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                tmpSinkHelper.m_dwCookie = cookie;
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_OutputCompleteEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
@@ -298,7 +282,6 @@ namespace ValreZo
         public void add_DirectIOEvent(__VelmebexEcrNucleo_DirectIOEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 Monitor.Enter(this);
@@ -307,9 +290,7 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                tmpSinkHelper.m_dwCookie = cookie;
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_DirectIOEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }
@@ -357,7 +338,6 @@ namespace ValreZo
         public void add_ReceiveDataEvent(__VelmebexEcrNucleo_ReceiveDataEventEventHandler handler)
         {
             __VelmebexEcrNucleo_SinkHelper tmpSinkHelper;
-            int cookie;
             try
             {
                 Monitor.Enter(this);
@@ -366,9 +346,7 @@ namespace ValreZo
                     Init();
                 }
                 tmpSinkHelper = new __VelmebexEcrNucleo_SinkHelper();
-                cookie = 0;
-                m_ConnectionPoint.Advise(tmpSinkHelper, out cookie);
-                tmpSinkHelper.m_dwCookie = cookie;
+                m_ConnectionPoint.Advise(tmpSinkHelper, out tmpSinkHelper.m_dwCookie);
                 tmpSinkHelper.m_ReceiveDataEventDelegate = handler;
                 m_aEventSinkHelpers.Add(tmpSinkHelper);
             }

@@ -30,34 +30,34 @@ namespace AxValreZo
         {
             add
             {
-                __VelmebexEcrNucleo_DataEventEventHandler eventHandler = this.m_onDataEvent;
-                __VelmebexEcrNucleo_DataEventEventHandler handler2;
+                __VelmebexEcrNucleo_DataEventEventHandler current = this.m_onDataEvent;
+                __VelmebexEcrNucleo_DataEventEventHandler expected;
                 // Lock-free subscribe. If another thread replaced m_onDataEvent between the read
                 // and the CompareExchange, the exchange fails and the loop retries against the new
                 // value. This way no concurrent add or remove is lost.
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_DataEventEventHandler handler3 = (__VelmebexEcrNucleo_DataEventEventHandler) System.Delegate.Combine(handler2, value);
-                    // CompareExchange returns the value it found. That value equals handler2 only
+                    expected = current;
+                    __VelmebexEcrNucleo_DataEventEventHandler updated = (__VelmebexEcrNucleo_DataEventEventHandler) System.Delegate.Combine(expected, value);
+                    // CompareExchange returns the value it found. That value equals expected only
                     // when the swap took place.
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_DataEventEventHandler>(ref this.m_onDataEvent, handler3, handler2);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_DataEventEventHandler>(ref this.m_onDataEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_DataEventEventHandler eventHandler = this.m_onDataEvent;
-                __VelmebexEcrNucleo_DataEventEventHandler handler2;
+                __VelmebexEcrNucleo_DataEventEventHandler current = this.m_onDataEvent;
+                __VelmebexEcrNucleo_DataEventEventHandler expected;
                 // Same retry loop for unsubscribe. Removing a handler that was never added leaves
                 // the list unchanged, and the loop still ends on the first pass.
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_DataEventEventHandler handler3 = (__VelmebexEcrNucleo_DataEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_DataEventEventHandler>(ref this.m_onDataEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_DataEventEventHandler updated = (__VelmebexEcrNucleo_DataEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_DataEventEventHandler>(ref this.m_onDataEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -67,27 +67,27 @@ namespace AxValreZo
             {
                 // Same lock-free add pattern as DataEvent. The other five events repeat it, each
                 // on its own backing field.
-                __VelmebexEcrNucleo_StatusUpdateEventEventHandler eventHandler = this.m_onStatusUpdateEvent;
-                __VelmebexEcrNucleo_StatusUpdateEventEventHandler handler2;
+                __VelmebexEcrNucleo_StatusUpdateEventEventHandler current = this.m_onStatusUpdateEvent;
+                __VelmebexEcrNucleo_StatusUpdateEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_StatusUpdateEventEventHandler handler3 = (__VelmebexEcrNucleo_StatusUpdateEventEventHandler) System.Delegate.Combine(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_StatusUpdateEventEventHandler>(ref this.m_onStatusUpdateEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_StatusUpdateEventEventHandler updated = (__VelmebexEcrNucleo_StatusUpdateEventEventHandler) System.Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_StatusUpdateEventEventHandler>(ref this.m_onStatusUpdateEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_StatusUpdateEventEventHandler eventHandler = this.m_onStatusUpdateEvent;
-                __VelmebexEcrNucleo_StatusUpdateEventEventHandler handler2;
+                __VelmebexEcrNucleo_StatusUpdateEventEventHandler current = this.m_onStatusUpdateEvent;
+                __VelmebexEcrNucleo_StatusUpdateEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_StatusUpdateEventEventHandler handler3 = (__VelmebexEcrNucleo_StatusUpdateEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_StatusUpdateEventEventHandler>(ref this.m_onStatusUpdateEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_StatusUpdateEventEventHandler updated = (__VelmebexEcrNucleo_StatusUpdateEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_StatusUpdateEventEventHandler>(ref this.m_onStatusUpdateEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -95,27 +95,27 @@ namespace AxValreZo
         {
             add
             {
-                __VelmebexEcrNucleo_ErrorEventEventHandler eventHandler = this.m_onErrorEvent;
-                __VelmebexEcrNucleo_ErrorEventEventHandler handler2;
+                __VelmebexEcrNucleo_ErrorEventEventHandler current = this.m_onErrorEvent;
+                __VelmebexEcrNucleo_ErrorEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_ErrorEventEventHandler handler3 = (__VelmebexEcrNucleo_ErrorEventEventHandler) System.Delegate.Combine(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_ErrorEventEventHandler>(ref this.m_onErrorEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_ErrorEventEventHandler updated = (__VelmebexEcrNucleo_ErrorEventEventHandler) System.Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_ErrorEventEventHandler>(ref this.m_onErrorEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_ErrorEventEventHandler eventHandler = this.m_onErrorEvent;
-                __VelmebexEcrNucleo_ErrorEventEventHandler handler2;
+                __VelmebexEcrNucleo_ErrorEventEventHandler current = this.m_onErrorEvent;
+                __VelmebexEcrNucleo_ErrorEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_ErrorEventEventHandler handler3 = (__VelmebexEcrNucleo_ErrorEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_ErrorEventEventHandler>(ref this.m_onErrorEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_ErrorEventEventHandler updated = (__VelmebexEcrNucleo_ErrorEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_ErrorEventEventHandler>(ref this.m_onErrorEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -123,27 +123,27 @@ namespace AxValreZo
         {
             add
             {
-                __VelmebexEcrNucleo_OutputCompleteEventEventHandler eventHandler = this.m_onOutputCompleteEvent;
-                __VelmebexEcrNucleo_OutputCompleteEventEventHandler handler2;
+                __VelmebexEcrNucleo_OutputCompleteEventEventHandler current = this.m_onOutputCompleteEvent;
+                __VelmebexEcrNucleo_OutputCompleteEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_OutputCompleteEventEventHandler handler3 = (__VelmebexEcrNucleo_OutputCompleteEventEventHandler) System.Delegate.Combine(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_OutputCompleteEventEventHandler>(ref this.m_onOutputCompleteEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_OutputCompleteEventEventHandler updated = (__VelmebexEcrNucleo_OutputCompleteEventEventHandler) System.Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_OutputCompleteEventEventHandler>(ref this.m_onOutputCompleteEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_OutputCompleteEventEventHandler eventHandler = this.m_onOutputCompleteEvent;
-                __VelmebexEcrNucleo_OutputCompleteEventEventHandler handler2;
+                __VelmebexEcrNucleo_OutputCompleteEventEventHandler current = this.m_onOutputCompleteEvent;
+                __VelmebexEcrNucleo_OutputCompleteEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_OutputCompleteEventEventHandler handler3 = (__VelmebexEcrNucleo_OutputCompleteEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_OutputCompleteEventEventHandler>(ref this.m_onOutputCompleteEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_OutputCompleteEventEventHandler updated = (__VelmebexEcrNucleo_OutputCompleteEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_OutputCompleteEventEventHandler>(ref this.m_onOutputCompleteEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -151,27 +151,27 @@ namespace AxValreZo
         {
             add
             {
-                __VelmebexEcrNucleo_DirectIOEventEventHandler eventHandler = this.m_onDirectIOEvent;
-                __VelmebexEcrNucleo_DirectIOEventEventHandler handler2;
+                __VelmebexEcrNucleo_DirectIOEventEventHandler current = this.m_onDirectIOEvent;
+                __VelmebexEcrNucleo_DirectIOEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_DirectIOEventEventHandler handler3 = (__VelmebexEcrNucleo_DirectIOEventEventHandler) System.Delegate.Combine(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_DirectIOEventEventHandler>(ref this.m_onDirectIOEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_DirectIOEventEventHandler updated = (__VelmebexEcrNucleo_DirectIOEventEventHandler) System.Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_DirectIOEventEventHandler>(ref this.m_onDirectIOEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_DirectIOEventEventHandler eventHandler = this.m_onDirectIOEvent;
-                __VelmebexEcrNucleo_DirectIOEventEventHandler handler2;
+                __VelmebexEcrNucleo_DirectIOEventEventHandler current = this.m_onDirectIOEvent;
+                __VelmebexEcrNucleo_DirectIOEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_DirectIOEventEventHandler handler3 = (__VelmebexEcrNucleo_DirectIOEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_DirectIOEventEventHandler>(ref this.m_onDirectIOEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_DirectIOEventEventHandler updated = (__VelmebexEcrNucleo_DirectIOEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_DirectIOEventEventHandler>(ref this.m_onDirectIOEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -179,27 +179,27 @@ namespace AxValreZo
         {
             add
             {
-                __VelmebexEcrNucleo_ReceiveDataEventEventHandler eventHandler = this.m_onReceiveDataEvent;
-                __VelmebexEcrNucleo_ReceiveDataEventEventHandler handler2;
+                __VelmebexEcrNucleo_ReceiveDataEventEventHandler current = this.m_onReceiveDataEvent;
+                __VelmebexEcrNucleo_ReceiveDataEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_ReceiveDataEventEventHandler handler3 = (__VelmebexEcrNucleo_ReceiveDataEventEventHandler) System.Delegate.Combine(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_ReceiveDataEventEventHandler>(ref this.m_onReceiveDataEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_ReceiveDataEventEventHandler updated = (__VelmebexEcrNucleo_ReceiveDataEventEventHandler) System.Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_ReceiveDataEventEventHandler>(ref this.m_onReceiveDataEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
             remove
             {
-                __VelmebexEcrNucleo_ReceiveDataEventEventHandler eventHandler = this.m_onReceiveDataEvent;
-                __VelmebexEcrNucleo_ReceiveDataEventEventHandler handler2;
+                __VelmebexEcrNucleo_ReceiveDataEventEventHandler current = this.m_onReceiveDataEvent;
+                __VelmebexEcrNucleo_ReceiveDataEventEventHandler expected;
                 do
                 {
-                    handler2 = eventHandler;
-                    __VelmebexEcrNucleo_ReceiveDataEventEventHandler handler3 = (__VelmebexEcrNucleo_ReceiveDataEventEventHandler) System.Delegate.Remove(handler2, value);
-                    eventHandler = Interlocked.CompareExchange<__VelmebexEcrNucleo_ReceiveDataEventEventHandler>(ref this.m_onReceiveDataEvent, handler3, handler2);
+                    expected = current;
+                    __VelmebexEcrNucleo_ReceiveDataEventEventHandler updated = (__VelmebexEcrNucleo_ReceiveDataEventEventHandler) System.Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<__VelmebexEcrNucleo_ReceiveDataEventEventHandler>(ref this.m_onReceiveDataEvent, updated, expected);
                 }
-                while (eventHandler != handler2);
+                while (current != expected);
             }
         }
 
@@ -386,12 +386,12 @@ namespace AxValreZo
             // cannot supply defaults for them. Invoke writes by-ref results back into typedArgs,
             // not into the caller's variables. Exceptions thrown by the control reach the caller
             // wrapped in TargetInvocationException, unlike the six-argument overload.
-            int num = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecItem").Invoke(this.ocx, typedArgs);
+            int result = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecItem").Invoke(this.ocx, typedArgs);
             // Only description and price are copied back to the caller. Any values the control
             // writes into the four filled-in slots are dropped.
             description = (string) typedArgs[0];
             price = (decimal) typedArgs[1];
-            return num;
+            return result;
         }
 
         public virtual int PrintRecItem(ref string description, ref decimal price, ref int quantity, ref int vatInfo, ref int unitPrice, ref string unitName)
@@ -414,13 +414,13 @@ namespace AxValreZo
             // The call goes through reflection, so the results land in typedArgs and must be
             // copied back by hand. Exceptions from the control arrive wrapped in
             // TargetInvocationException.
-            int num = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecItemAdjustment").Invoke(this.ocx, typedArgs);
+            int result = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecItemAdjustment").Invoke(this.ocx, typedArgs);
             // The three caller-supplied values are copied back in the same order they were packed.
             // The filled vatInfo slot is dropped.
             adjustmentType = (int) typedArgs[0];
             description = (string) typedArgs[1];
             amount = (decimal) typedArgs[2];
-            return num;
+            return result;
         }
 
         public virtual int PrintRecItemAdjustment(ref int adjustmentType, ref string description, ref decimal amount, ref int vatInfo)
@@ -460,12 +460,12 @@ namespace AxValreZo
             object[] typedArgs = new object[] { description, amount, 0 };
             // The call goes through reflection, so the control's exceptions arrive wrapped in
             // TargetInvocationException.
-            int num = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecRefund").Invoke(this.ocx, typedArgs);
+            int result = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecRefund").Invoke(this.ocx, typedArgs);
             // Only description and amount go back to the caller. The filled vatInfo slot is
             // dropped.
             description = (string) typedArgs[0];
             amount = (decimal) typedArgs[1];
-            return num;
+            return result;
         }
 
         public virtual int PrintRecRefund(ref string description, ref decimal amount, ref int vatInfo)
@@ -546,13 +546,13 @@ namespace AxValreZo
             // The short form fills adjustmentType as 0, adjustment as 0 and vatInfo as 0. Only the
             // first three slots are copied back afterwards.
             object[] typedArgs = new object[] { description, amount, quantity, 0, new decimal(0.0), 0 };
-            int num = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecVoidItem").Invoke(this.ocx, typedArgs);
+            int result = (int) typeof(_VelmebexEcrNucleo).GetMethod("PrintRecVoidItem").Invoke(this.ocx, typedArgs);
             // The copy order must match the packing order in typedArgs. Slot 0 is description,
             // slot 1 is amount and slot 2 is quantity.
             description = (string) typedArgs[0];
             amount = (decimal) typedArgs[1];
             quantity = (int) typedArgs[2];
-            return num;
+            return result;
         }
 
         public virtual int PrintRecVoidItem(ref string description, ref decimal amount, ref int quantity, ref int adjustmentType, ref decimal adjustment, ref int vatInfo)

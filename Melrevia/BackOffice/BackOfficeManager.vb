@@ -214,8 +214,7 @@ Namespace BackOffice
       ' Prepare data for transmission
       Dim data As New ArrayList
 
-      For Each row In fields
-        Dim entry As DictionaryEntry = row
+      For Each entry As DictionaryEntry In fields
         data.Add(entry.Key.ToString() + "=" + System.Web.HttpUtility.UrlEncode(entry.Value.ToString()))
       Next
 
@@ -280,9 +279,9 @@ Namespace BackOffice
           doc.LoadXml(client.UploadString(_domain + "/wsdl/index.php", xml))
         End Using
 
-        Dim reader2 As New XmlNodeReader(doc)
+        Dim reader As New XmlNodeReader(doc)
         Dim ds As New DataSet
-        ds.ReadXml(reader2)
+        ds.ReadXml(reader)
 
         ' Check if there are rows in results
         If Not ds.Tables("item") Is Nothing Then
@@ -308,9 +307,9 @@ Namespace BackOffice
 
         ' Find detailed error
         If ex.Response IsNot Nothing Then
-          Using reader2 As New StreamReader(ex.Response.GetResponseStream)
+          Using reader As New StreamReader(ex.Response.GetResponseStream)
             Dim ds As New DataSet
-            ds.ReadXml(reader2)
+            ds.ReadXml(reader)
             If ds.Tables("fault") IsNot Nothing AndAlso ds.Tables("fault").Rows.Count > 0 Then
               message = ds.Tables("fault").Rows(0).Item("faultstring").ToString()
             End If

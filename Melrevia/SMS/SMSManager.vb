@@ -181,8 +181,7 @@ Namespace SMS
       ' Prepare data for transmission
       Dim data As New ArrayList
 
-      For Each row In fields
-        Dim entry As DictionaryEntry = row
+      For Each entry As DictionaryEntry In fields
         data.Add(entry.Key.ToString() + "=" + System.Web.HttpUtility.UrlEncode(entry.Value.ToString()))
       Next
 

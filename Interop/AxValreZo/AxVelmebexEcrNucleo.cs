@@ -678,13 +678,13 @@ namespace AxValreZo
             return this.ocx.SetDate(ref data);
         }
 
-        public virtual int SetHeaderLine(ref int lineNumber, ref string test, ref bool doubleWidth)
+        public virtual int SetHeaderLine(ref int lineNumber, ref string text, ref bool doubleWidth)
         {
             if (ReferenceEquals(this.ocx, null))
             {
                 throw new AxHost.InvalidActiveXStateException("SetHeaderLine", AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            return this.ocx.SetHeaderLine(ref lineNumber, ref test, ref doubleWidth);
+            return this.ocx.SetHeaderLine(ref lineNumber, ref text, ref doubleWidth);
         }
 
         public virtual int SetVatTable()

@@ -79,7 +79,7 @@ namespace ValreZo
         int PrintPeriodicTotalsReport(ref string date1, ref string date2);
         int SetDate(ref string data);
         int GetDate(ref string dateTime);
-        int SetHeaderLine(ref int lineNumber, ref string test, ref bool doubleWidth);
+        int SetHeaderLine(ref int lineNumber, ref string text, ref bool doubleWidth);
         int SetVatValue(ref int vatID, ref string vatValue);
         int SetVatTable();
         int GetData(ref int dataItem, ref Array optArgs, ref string data);

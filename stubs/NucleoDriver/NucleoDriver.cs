@@ -251,9 +251,9 @@ namespace NucleoStandIn
             return ResultCode = Success;
         }
 
-        public int SetHeaderLine(ref int lineNumber, ref string test, ref bool doubleWidth)
+        public int SetHeaderLine(ref int lineNumber, ref string text, ref bool doubleWidth)
         {
-            headerLines[lineNumber] = test;
+            headerLines[lineNumber] = text;
             return ResultCode = Success;
         }
 
